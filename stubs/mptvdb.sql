@@ -2,9 +2,7 @@
 -- IRS.vb reads and writes, and the user that Settings.xml names. Loading it empties the table.
 CREATE DATABASE IF NOT EXISTS mptvdb;
 CREATE USER IF NOT EXISTS 'irs'@'localhost' IDENTIFIED BY 'irs';
-CREATE USER IF NOT EXISTS 'irs'@'127.0.0.1' IDENTIFIED BY 'irs';
 GRANT ALL ON mptvdb.* TO 'irs'@'localhost';
-GRANT ALL ON mptvdb.* TO 'irs'@'127.0.0.1';
 USE mptvdb;
 DROP TABLE IF EXISTS recording;
 CREATE TABLE recording (

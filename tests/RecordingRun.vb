@@ -1,8 +1,8 @@
 ''' <summary>
-''' One run of the built program as its users start it: a copy of its output folder with its own
-''' Settings.xml, MariaDB from stubs/start.sh (which empties `recording`), a TVSeries database and
-''' recordings with their XML tag files and rows, then mono with MONO_IOMAP=all on the display
-''' that the test command starts (xvfb-run).
+''' One run of the built program as its users start it: a copy of its output folder, its
+''' Settings.xml pointed at this run, MariaDB from stubs/start.sh (which empties `recording`), a
+''' TVSeries database and recordings with their XML tag files and rows, then mono with
+''' MONO_IOMAP=all on the display that the test command starts (xvfb-run).
 ''' </summary>
 Public Class RecordingRun
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "irs-test-" & Guid.NewGuid().ToString("N"))
@@ -20,12 +20,16 @@ Public Class RecordingRun
     Public Sub New(series As String, episodes As String, Optional file As String = "(Serie) - S(SeasonNum)E(EpisodeNum).(Episode).(ext)", Optional moveFile As Integer = 0)
         Directory.CreateDirectory(Recordings)
         Shell("bash", """" & Root & "/stubs/start.sh""")
-        Shell("bash", "-c ""cp -r '" & ProgramDir & "' '" & Program & "' && sqlite3 '" & Folder & "/tv.db3' < '" & Root & "/stubs/tvseries.sql'""")
-        Sqlite("INSERT INTO online_series VALUES " & series & "; INSERT INTO online_episodes VALUES " & episodes)
-        Call New XElement("Config", New XElement("Server", "localhost"), New XElement("User", "irs"), New XElement("Password", "irs"),
-            New XElement("DBPath_MPTVSeries", Folder & "/tv.db3"), New XElement("StartDelay", 0), New XElement("EndDelay", 0),
-            New XElement("File", file), New XElement("MoveFile", moveFile),
-            New XElement("SeriesPath", Folder & "/Series\(Serie)\Season (SeasonNum)")).Save(Path.Combine(Program, "Settings.xml"))
+        Shell("cp", "-r """ & ProgramDir & """ """ & Program & """")
+        Shell("sqlite3", """" & Folder & "/tv.db3"" "".read '" & Root & "/stubs/tvseries.sql'"" ""INSERT INTO online_series VALUES " &
+              series & "; INSERT INTO online_episodes VALUES " & episodes & """")
+        ' The shipped Settings.xml, pointed at this run's files
+        Dim settings = XDocument.Load(Path.Combine(Program, "Settings.xml"))
+        settings.Root.SetElementValue("DBPath_MPTVSeries", Folder & "/tv.db3")
+        settings.Root.SetElementValue("File", file)
+        settings.Root.SetElementValue("MoveFile", moveFile)
+        settings.Root.SetElementValue("SeriesPath", Folder & "/Series\(Serie)\Season (SeasonNum)")
+        settings.Save(Path.Combine(Program, "Settings.xml"))
     End Sub
 
     ''' <summary>A recording file, its XML tag file and its row, not yet numbered.</summary>
@@ -44,7 +48,7 @@ Public Class RecordingRun
         Return Shell("bash", "-c ""cd '" & Program & "' && MONO_IOMAP=all mono IRSIdentifyRecordedSeries.exe 2>&1 & " & beside & " wait""")
     End Function
 
-    ''' <summary>seriesNum|episodeNum|fileName of the row of a title and episode.</summary>
+    ''' <summary>seriesNum|episodeNum|fileName of the row of an episode.</summary>
     Public Function Row(episode As String) As String
         Return Mariadb("SELECT CONCAT_WS('|', seriesNum, episodeNum, fileName) FROM recording WHERE episodeName = '" & episode & "'").Trim()
     End Function
@@ -52,10 +56,6 @@ Public Class RecordingRun
     Private Function Mariadb(query As String) As String
         Return Shell("mariadb", "--socket=/tmp/irs-stubs/mariadb/mysqld.sock -uroot --raw -N mptvdb -e """ & query & """")
     End Function
-
-    Private Sub Sqlite(query As String)
-        Shell("sqlite3", """" & Folder & "/tv.db3"" """ & query & """")
-    End Sub
 
     Private Shared Function Shell(command As String, arguments As String) As String
         Dim info As New Diagnostics.ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
