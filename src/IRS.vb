@@ -98,7 +98,7 @@ Module IRS
                                         ' Check if new file exist
                                         If Not File.Exists(IFileName) Then
                                             File.Move(FFileName, IFileName)
-                                            File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
+                                            If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
                                             ' Change new FileName in TVServer DB
                                             FormerFile = IFileName
                                             IdentifyRecord = IdentifyRecord + 1
@@ -118,7 +118,7 @@ Module IRS
                                             If Not File.Exists(IFileName) Then
                                                 ' Move File to new location
                                                 File.Move(FFileName, IFileName)
-                                                File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
+                                                If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
                                                 ' Change new FileName in TVServer DB
                                                 FormerFile = IFileName
                                                 IdentifyRecord = IdentifyRecord + 1
@@ -145,7 +145,7 @@ Module IRS
                                         If Not File.Exists(IFileName) Then
                                             ' Move File to new location
                                             File.Move(FFileName, IFileName)
-                                            File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
+                                            If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
                                             ' Change new FileName in TVServer DB
                                             FormerFile = IFileName
                                             IdentifyRecord = IdentifyRecord + 1

@@ -6,6 +6,8 @@ Public Class IdentifyTests
     Public Sub RenamesInPlaceAndNumbersTheRecording()
         Dim irs As New RecordingRun(Simpsons, Episodes)
         irs.AddRecording("rec1", "The Simpsons", "Hello Bart")
+        irs.AddRecording("rec2", "The Simpsons", "Fear of Flying")
+        File.Delete(Path.Combine(irs.Recordings, "rec2.xml"))
         Dim output = irs.Run()
 
         Dim renamed = Path.Combine(irs.Recordings, "The Simpsons - S6E10.Hello Bart")
@@ -15,15 +17,19 @@ Public Class IdentifyTests
         Assert.Equal("6", values("SERIESNUM"))
         Assert.Equal("10", values("EPISODENUM"))
         Assert.Equal("6|10|" & irs.Recordings & "\The Simpsons - S6E10.Hello Bart.ts", irs.Row("Hello Bart"))
-        Assert.Contains("1 Episodes identified & updated", output)
-        Assert.Contains("1 renamed", output)
+        Assert.Equal("6|11|" & irs.Recordings & "\The Simpsons - S6E11.Fear of Flying.ts", irs.Row("Fear of Flying"))
+        Assert.True(File.Exists(Path.Combine(irs.Recordings, "The Simpsons - S6E11.Fear of Flying.ts")))
+        Assert.Contains("2 Episodes identified & updated", output)
+        Assert.Contains("2 renamed", output)
     End Sub
 
     <Fact>
     Public Sub MovesIntoTheSeriesFolderOrRenamesInPlaceWhenTaken()
-        Dim irs As New RecordingRun(Simpsons, Episodes, moveFile:=1)
+        Dim irs As New RecordingRun(Simpsons, Episodes & ", (1, 'Bart of Darkness', 6, 1)", moveFile:=1)
         irs.AddRecording("rec1", "The Simpsons", "Hello Bart")
         irs.AddRecording("rec2", "The Simpsons", "Fear of Flying")
+        irs.AddRecording("rec3", "The Simpsons", "Bart of Darkness")
+        File.Delete(Path.Combine(irs.Recordings, "rec3.xml"))
         Dim season = Path.Combine(irs.Folder, "Series", "The Simpsons", "Season 6")
         Directory.CreateDirectory(season)
         File.WriteAllText(Path.Combine(season, "The Simpsons - S6E11.Fear of Flying.ts"), "taken")
@@ -34,6 +40,7 @@ Public Class IdentifyTests
         Assert.True(File.Exists(Path.Combine(irs.Recordings, "The Simpsons - S6E11.Fear of Flying.ts")))
         Assert.True(File.Exists(Path.Combine(irs.Recordings, "The Simpsons - S6E11.Fear of Flying.xml")))
         Assert.EndsWith("Season 6\The Simpsons - S6E10.Hello Bart.ts", irs.Row("Hello Bart"))
+        Assert.EndsWith("Season 6\The Simpsons - S6E1.Bart of Darkness.ts", irs.Row("Bart of Darkness"))
     End Sub
 
     <Fact>
