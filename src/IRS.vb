@@ -54,12 +54,12 @@ Module IRS
                         End While
                         DBZugriff.TVSeriesDBReadOpenClose()
                         ' Get episode from TVSeries DB
-                        DBZugriff.TVSeriesDBReadOpen("Select * from online_episodes where SeriesID ='" & TVSeriesSerieID & "'")
+                        DBZugriff.TVSeriesDBReadOpen("Select * from online_episodes where SeriesID ='" & TVSeriesSerieID & "' order by length(EpisodeName) desc")
                         Dim FoundInTV As Boolean = False
                         While DBZugriff.SQLReader.Read
                             ' Compare episode (TVServer -> TVSeries)
-                            ' If episode exists 
-                            If InStr(DBZugriff.TVServerReader.Item("episodeName").ToString, DBZugriff.SQLReader.Item("EpisodeName").ToString) Then
+                            ' If episode exists (the longest name first, so a part of another name matches last)
+                            If DBZugriff.SQLReader.Item("EpisodeName").ToString <> "" AndAlso InStr(DBZugriff.TVServerReader.Item("episodeName").ToString, DBZugriff.SQLReader.Item("EpisodeName").ToString) Then
                                 ' If Episode is not recording
                                 If DBZugriff.TVServerReader.Item("isRecording") = 0 Then
                                     Console.WriteLine("Epsiode (TVServer DB): " & DBZugriff.TVServerReader.Item("EpisodeName"))

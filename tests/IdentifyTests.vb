@@ -4,7 +4,8 @@ Public Class IdentifyTests
 
     <Fact>
     Public Sub RenamesInPlaceAndNumbersTheRecording()
-        Dim irs As New RecordingRun(Simpsons, Episodes)
+        ' "Hello", read first, is only a part of "Hello Bart"
+        Dim irs As New RecordingRun(Simpsons, "(1, 'Hello', 1, 2), " & Episodes)
         irs.AddRecording("rec1", "The Simpsons", "Hello Bart")
         irs.AddRecording("rec2", "The Simpsons", "Fear of Flying")
         File.Delete(Path.Combine(irs.Recordings, "rec2.xml"))
@@ -45,7 +46,7 @@ Public Class IdentifyTests
 
     <Fact>
     Public Sub LeavesRecordingNotFoundAndUnknownSeriesAlone()
-        Dim irs As New RecordingRun(Simpsons, Episodes)
+        Dim irs As New RecordingRun(Simpsons, "(1, '', 1, 1), " & Episodes)
         irs.AddRecording("rec1", "The Simpsons", "Hello Bart", isRecording:=1)
         irs.AddRecording("rec2", "The Simpsons", "Lisa on Ice")
         irs.AddRecording("rec3", "Tagesschau", "20 Uhr")
