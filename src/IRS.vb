@@ -216,6 +216,9 @@ Module IRS
     Private Function PathPart(ByVal value As Object) As String
         Dim part As String = CStr(value)
         part = part.Replace(Path.DirectorySeparatorChar, "_"c).Replace(Path.AltDirectorySeparatorChar, "_"c)
+        For Each invalid As Char In Path.GetInvalidFileNameChars()
+            part = part.Replace(invalid, "_"c)
+        Next
         If part.Contains(".") AndAlso part.Trim(" "c, "."c).Length = 0 Then
             part = part.Replace("."c, "_"c)
         End If
