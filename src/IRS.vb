@@ -58,7 +58,7 @@ Module IRS
                         Dim FoundInTV As Boolean = False
                         While DBZugriff.SQLReader.Read
                             ' Compare episode (TVServer -> TVSeries)
-                            ' If episode exists (the longest name first, so a part of another name matches last)
+                            ' If episode exists (names come longest first, so one that is only a part of another is tried after it)
                             If DBZugriff.SQLReader.Item("EpisodeName").ToString <> "" AndAlso InStr(DBZugriff.TVServerReader.Item("episodeName").ToString, DBZugriff.SQLReader.Item("EpisodeName").ToString) Then
                                 ' If Episode is not recording
                                 If DBZugriff.TVServerReader.Item("isRecording") = 0 Then
