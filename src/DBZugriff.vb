@@ -6,8 +6,8 @@ Module DBZugriff
     Public SQLitecon As New SQLite.SQLiteConnection
     Public SQLitecmd As New SQLite.SQLiteCommand
     Public SQLReader As SQLite.SQLiteDataReader
-    Public SQLconnect3 As New SQLite.SQLiteConnection
-    Public SQLcommand3 As New SQLite.SQLiteCommand
+    Public SQLiteconCount As New SQLite.SQLiteConnection
+    Public SQLitecmdCount As New SQLite.SQLiteCommand
     Public MySQLconnect As New MySql.Data.MySqlClient.MySqlConnection
     Public MySQLcommand As New MySql.Data.MySqlClient.MySqlCommand
     Public TVServerReader As MySql.Data.MySqlClient.MySqlDataReader
@@ -21,7 +21,7 @@ Module DBZugriff
             SQLitecon.Open()
             SQLitecmd = SQLitecon.CreateCommand
             SQLitecmd.CommandText = SQLString
-            ' The reader is left open for the caller, who must call TVSeriesDBReadOpenClose once
+            ' The reader is left open for the caller, who must call TVSeriesDBReadClose once
             ' done reading.
             SQLReader = SQLitecmd.ExecuteReader()
         Catch ex As Exception
@@ -35,7 +35,7 @@ Module DBZugriff
         End Try
     End Sub
     ''' <summary> Schliessen der Abfrage an die DB </summary>
-    Public Sub TVSeriesDBReadOpenClose()
+    Public Sub TVSeriesDBReadClose()
         Try
 
             SQLitecmd.Dispose()
@@ -51,18 +51,18 @@ Module DBZugriff
     Public Sub TVSeriesDBCount(ByVal SQLString As String)
         Try
             AnzahlRead = 0
-            SQLconnect3.ConnectionString = "Data Source=" & SettingsFileRead(SettingOption.DBPath_MPTVSeries)
+            SQLiteconCount.ConnectionString = "Data Source=" & SettingsFileRead(SettingOption.DBPath_MPTVSeries)
             ' This is a separate connection, so a count can run while SQLReader is still open.
-            SQLconnect3.Open()
-            SQLcommand3 = SQLconnect3.CreateCommand
-            SQLcommand3.CommandText = SQLString
+            SQLiteconCount.Open()
+            SQLitecmdCount = SQLiteconCount.CreateCommand
+            SQLitecmdCount.CommandText = SQLString
             ' A query with no rows gives 0. A NULL result cannot convert to Long, so it throws and
             ' ends the program.
-            AnzahlRead = SQLcommand3.ExecuteScalar
+            AnzahlRead = SQLitecmdCount.ExecuteScalar
         Catch ex As Exception
             MsgBox("TVSeries DB: " & ex.Message)
-            SQLcommand3.Dispose()
-            SQLconnect3.Close()
+            SQLitecmdCount.Dispose()
+            SQLiteconCount.Close()
             End
         End Try
     End Sub
@@ -70,8 +70,8 @@ Module DBZugriff
     Public Sub TVSeriesDBCountClose()
         Try
 
-            SQLcommand3.Dispose()
-            SQLconnect3.Close()
+            SQLitecmdCount.Dispose()
+            SQLiteconCount.Close()
         Catch ex As Exception
             MsgBox("TVSeries DB: " & ex.Message)
             End
@@ -113,7 +113,7 @@ Module DBZugriff
     ''' The write uses its own connection, opened and closed on each call, so it works while a TV
     ''' Server read is open.
     ''' </summary>
-    Public Sub TVServerDBWrite(ByVal SQLString2 As String)
+    Public Sub TVServerDBWrite(ByVal SQLString As String)
         MySQLconWrite.ConnectionString = "server=" & SettingsFileRead(SettingOption.Server) & ";" _
                    & "uid=" & SettingsFileRead(SettingOption.User) & ";" _
                     & "pwd=" & SettingsFileRead(SettingOption.Password) & ";" _
@@ -122,7 +122,7 @@ Module DBZugriff
         Try
 
             MySQLconWrite.Open()
-            MySQLcmdWrite.CommandText = SQLString2
+            MySQLcmdWrite.CommandText = SQLString
             MySQLcmdWrite.ExecuteNonQuery()
             MySQLconWrite.Close()
         Catch ex As Exception

@@ -52,7 +52,7 @@ Module IRS
                             TVSeriesSerieID = DBZugriff.SQLReader.Item("ID")
                             Console.WriteLine("SeriesID: " & TVSeriesSerieID)
                         End While
-                        DBZugriff.TVSeriesDBReadOpenClose()
+                        DBZugriff.TVSeriesDBReadClose()
                         ' Get episode from TVSeries DB
                         DBZugriff.TVSeriesDBReadOpen("Select * from online_episodes where SeriesID ='" & TVSeriesSerieID & "' order by length(EpisodeName) desc")
                         Dim FoundInTV As Boolean = False
@@ -183,7 +183,7 @@ Module IRS
                             Console.WriteLine("------------------------------------------------> not found in TVSeries DB")
                             UnIdentify = UnIdentify + 1
                         End If
-                        DBZugriff.TVSeriesDBReadOpenClose()
+                        DBZugriff.TVSeriesDBReadClose()
                         Console.WriteLine("")
                     End If
                     DBZugriff.TVSeriesDBCountClose()
