@@ -15,7 +15,7 @@ Module IRS
         Dim UnIdentify As Long
         Dim IdentifyRecord As Long
         Dim IdentifyUnlock As Long
-        Dim FormerFile As String
+        Dim DBFileName As String
         Dim IdentifyFile As String
         Dim NotIdentifyXML As Long
         ' Sleep until TVServer/MCEBuddy exit
@@ -67,65 +67,65 @@ Module IRS
                                     ' Episode found Count
                                     Identify = Identify + 1
                                     ' Get Filename
-                                    Dim FFileName As String = CStr(DBZugriff.TVServerReader.Item("fileName"))
+                                    Dim RecordFileName As String = CStr(DBZugriff.TVServerReader.Item("fileName"))
                                     ' XML filename
-                                    XMLFileName = Path.GetDirectoryName(FFileName) & "\" & Path.GetFileNameWithoutExtension(FFileName) & ".xml"
+                                    XMLFileName = Path.GetDirectoryName(RecordFileName) & "\" & Path.GetFileNameWithoutExtension(RecordFileName) & ".xml"
                                     ' Create new filename
-                                    Dim IFileName As String
+                                    Dim NewFileName As String
                                     Dim SeriesPath As String = Replace(Replace(Replace(Replace( _
                                                                        Setting.SettingsFileRead(Setting.SettingOption.SeriesPath), _
                                                            "(Serie)", PathPart(DBZugriff.TVServerReader.Item("title"))), _
                                                            "(SeasonNum)", PathPart(DBZugriff.SQLReader.Item("SeasonIndex"))), _
                                                            "(EpisodeNum)", PathPart(DBZugriff.SQLReader.Item("EpisodeIndex"))), _
                                                            "(Episode)", PathPart(DBZugriff.SQLReader.Item("EpisodeName")))
-                                    IFileName = SeriesPath & "\" & Replace(Replace(Replace(Replace(Replace( _
+                                    NewFileName = SeriesPath & "\" & Replace(Replace(Replace(Replace(Replace( _
                                                        Setting.SettingsFileRead(Setting.SettingOption.File), _
                                            "(Serie)", PathPart(DBZugriff.TVServerReader.Item("title"))), _
                                            "(SeasonNum)", PathPart(DBZugriff.SQLReader.Item("SeasonIndex"))), _
                                            "(EpisodeNum)", PathPart(DBZugriff.SQLReader.Item("EpisodeIndex"))), _
                                            "(Episode)", PathPart(DBZugriff.SQLReader.Item("EpisodeName"))), _
-                                           ".(ext)", Path.GetExtension(FFileName))
+                                           ".(ext)", Path.GetExtension(RecordFileName))
 
                                     If Setting.SettingsFileRead(Setting.SettingOption.MoveFile) = 1 Then
                                         IdentifyFile = "renamed and moved"
                                         ' Write tag inside XML file
                                         WriteXMLFile(XMLFileName)
                                         ' Check if FilePath not exist, crate new path
-                                        If Not Directory.Exists(Path.GetDirectoryName(IFileName)) Then
-                                            Directory.CreateDirectory(Path.GetDirectoryName(IFileName))
+                                        If Not Directory.Exists(Path.GetDirectoryName(NewFileName)) Then
+                                            Directory.CreateDirectory(Path.GetDirectoryName(NewFileName))
                                         End If
                                         ' Rename record & XML file
                                         ' Check if new file exist
-                                        If Not File.Exists(IFileName) Then
-                                            File.Move(FFileName, IFileName)
-                                            If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
+                                        If Not File.Exists(NewFileName) Then
+                                            File.Move(RecordFileName, NewFileName)
+                                            If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(NewFileName) & "\" & Path.GetFileNameWithoutExtension(NewFileName) & ".xml")
                                             ' Change new FileName in TVServer DB
-                                            FormerFile = IFileName
+                                            DBFileName = NewFileName
                                             IdentifyRecord = IdentifyRecord + 1
                                             Console.WriteLine("Record & XML File renamed & moved")
                                         Else
                                             IdentifyFile = "renamed"
                                             ' Check if filepath not same as in tvserver db
-                                            IFileName = Path.GetDirectoryName(FFileName) & "\" & Replace(Replace(Replace(Replace(Replace( _
+                                            NewFileName = Path.GetDirectoryName(RecordFileName) & "\" & Replace(Replace(Replace(Replace(Replace( _
                                                           Setting.SettingsFileRead(Setting.SettingOption.File), _
                                               "(Serie)", PathPart(DBZugriff.TVServerReader.Item("title"))), _
                                               "(SeasonNum)", PathPart(DBZugriff.SQLReader.Item("SeasonIndex"))), _
                                               "(EpisodeNum)", PathPart(DBZugriff.SQLReader.Item("EpisodeIndex"))), _
                                               "(Episode)", PathPart(DBZugriff.SQLReader.Item("EpisodeName"))), _
-                                              ".(ext)", Path.GetExtension(FFileName))
+                                              ".(ext)", Path.GetExtension(RecordFileName))
                                             ' Write tag inside XML file
                                             WriteXMLFile(XMLFileName)
-                                            If Not File.Exists(IFileName) Then
+                                            If Not File.Exists(NewFileName) Then
                                                 ' Move File to new location
-                                                File.Move(FFileName, IFileName)
-                                                If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
+                                                File.Move(RecordFileName, NewFileName)
+                                                If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(NewFileName) & "\" & Path.GetFileNameWithoutExtension(NewFileName) & ".xml")
                                                 ' Change new FileName in TVServer DB
-                                                FormerFile = IFileName
+                                                DBFileName = NewFileName
                                                 IdentifyRecord = IdentifyRecord + 1
                                                 Console.WriteLine("Record & XML File exist -> only renamed")
                                             Else
                                                 ' Change new FileName in TVServer DB
-                                                FormerFile = FFileName
+                                                DBFileName = RecordFileName
                                                 NotIdentifyXML = NotIdentifyXML + 1
                                                 Console.WriteLine("XML File not renamed")
                                             End If
@@ -133,26 +133,26 @@ Module IRS
                                     Else
                                         IdentifyFile = "renamed"
                                         ' Check if filepath not same as in tvserver db
-                                        IFileName = Path.GetDirectoryName(FFileName) & "\" & Replace(Replace(Replace(Replace(Replace( _
+                                        NewFileName = Path.GetDirectoryName(RecordFileName) & "\" & Replace(Replace(Replace(Replace(Replace( _
                                                           Setting.SettingsFileRead(Setting.SettingOption.File), _
                                               "(Serie)", PathPart(DBZugriff.TVServerReader.Item("title"))), _
                                               "(SeasonNum)", PathPart(DBZugriff.SQLReader.Item("SeasonIndex"))), _
                                               "(EpisodeNum)", PathPart(DBZugriff.SQLReader.Item("EpisodeIndex"))), _
                                               "(Episode)", PathPart(DBZugriff.SQLReader.Item("EpisodeName"))), _
-                                              ".(ext)", Path.GetExtension(FFileName))
+                                              ".(ext)", Path.GetExtension(RecordFileName))
                                         ' Write tag inside XML file
                                         WriteXMLFile(XMLFileName)
-                                        If Not File.Exists(IFileName) Then
+                                        If Not File.Exists(NewFileName) Then
                                             ' Move File to new location
-                                            File.Move(FFileName, IFileName)
-                                            If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(IFileName) & "\" & Path.GetFileNameWithoutExtension(IFileName) & ".xml")
+                                            File.Move(RecordFileName, NewFileName)
+                                            If File.Exists(XMLFileName) Then File.Move(XMLFileName, Path.GetDirectoryName(NewFileName) & "\" & Path.GetFileNameWithoutExtension(NewFileName) & ".xml")
                                             ' Change new FileName in TVServer DB
-                                            FormerFile = IFileName
+                                            DBFileName = NewFileName
                                             IdentifyRecord = IdentifyRecord + 1
                                             Console.WriteLine("XML File renamed")
                                         Else
                                             ' Change new FileName in TVServer DB
-                                            FormerFile = FFileName
+                                            DBFileName = RecordFileName
                                             NotIdentifyXML = NotIdentifyXML + 1
                                             Console.WriteLine("XML File not renamed")
                                         End If
@@ -161,7 +161,7 @@ Module IRS
                                                      " SET" & _
                                                      " seriesNum = '" & DBZugriff.SQLReader.Item("SeasonIndex") & "'," & _
                                                      " episodeNum = '" & DBZugriff.SQLReader.Item("EpisodeIndex") & "'," & _
-                                                     " fileName = '" & Replace(Replace(FormerFile, "\", "\\"), "'", "''") & "'" & _
+                                                     " fileName = '" & Replace(Replace(DBFileName, "\", "\\"), "'", "''") & "'" & _
                                                      " WHERE idRecording = '" & DBZugriff.TVServerReader.Item("idRecording") & "'")
                                     FoundInTV = True
                                     Console.WriteLine("------------------------------------------------> S" & DBZugriff.SQLReader.Item("SeasonIndex") & "E" & DBZugriff.SQLReader.Item("EpisodeIndex"))
