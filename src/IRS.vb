@@ -14,7 +14,7 @@ Module IRS
         Dim Identify As Long
         Dim UnIdentify As Long
         Dim IdentifyRecord As Long
-        Dim IdentifyUnlock As Long
+        Dim IdentifyIsRecording As Long
         Dim DBFileName As String
         Dim IdentifyFile As String
         Dim NotIdentifyXML As Long
@@ -22,7 +22,7 @@ Module IRS
         Threading.Thread.Sleep(Setting.SettingsFileRead(Setting.SettingOption.StartDelay))
         Identify = 0
         UnIdentify = 0
-        IdentifyUnlock = 0
+        IdentifyIsRecording = 0
         IdentifyRecord = 0
         NotIdentifyXML = 0
         IdentifyFile = Nothing
@@ -172,7 +172,7 @@ Module IRS
                                     Console.WriteLine("Epsiode (TVSeries DB): " & DBZugriff.SQLReader.Item("EpisodeName"))
                                     Console.WriteLine("------------------------------------------------> is recording, try later")
                                     FoundInTV = True
-                                    IdentifyUnlock = IdentifyUnlock + 1
+                                    IdentifyIsRecording = IdentifyIsRecording + 1
                                 End If
                             End If
                         End While
@@ -202,7 +202,7 @@ Module IRS
                     Console.WriteLine(NotIdentifyXML & " not " & IdentifyFile)
                 End If
                 Console.WriteLine("")
-                Console.WriteLine(IdentifyUnlock & " Episodes identified, but recording at the moment")
+                Console.WriteLine(IdentifyIsRecording & " Episodes identified, but recording at the moment")
                 Console.WriteLine(UnIdentify & " Episodes not found in MPSeries DB")
 
                 Threading.Thread.Sleep(Setting.SettingsFileRead(Setting.SettingOption.EndDelay))
