@@ -39,7 +39,7 @@ Module IRS
                 DBZugriff.TvServerDBReadOpen("Select * From recording where seriesNum < '1' OR episodeNum < '1' order by title")
                 While DBZugriff.TVServerReader.Read
                     Dim XMLFileName As String
-                    Dim TVServerRecordTitle As String = CStr(Replace(Replace(Replace(DBZugriff.TVServerReader.Item("title"), "(", "%"), ")", "%"), "'", "%"))
+                    Dim TVServerRecordTitle As String = Replace(Replace(Replace(DBZugriff.TVServerReader.Item("title"), "(", "%"), ")", "%"), "'", "%")
                     DBZugriff.TVSeriesDBCount("SELECT Count (*) As Anzahl From online_series where Pretty_Name LIKE '" & TVServerRecordTitle & "'")
                     If DBZugriff.AnzahlRead >= 1 Then
                         Console.WriteLine("")
